@@ -473,6 +473,7 @@ Public Class Form1
     End Sub
 
     Private Sub ToolStripButton31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton31.Click
+        ToolStripButton31.ShowDropDown()
     End Sub
 
 

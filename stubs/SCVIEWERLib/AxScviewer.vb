@@ -1,8 +1,9 @@
 ' A plain stand-in of the drawing viewer control that Form1 hosts. The real control is an outside
 ' renderer that can't be had here, and it isn't rebuilt: this Windows Forms control only lets
 ' Form1 run. It tells a file's type from its leading bytes, counts its pages, draws what
-' System.Drawing opens (any other file as a blank sheet with its name) and keeps one view of it,
-' while Export and Print only record what was asked of them.
+' System.Drawing opens (any other file as a blank sheet with its name), keeps one view of it, keeps
+' and plainly paints markup elements and measures, while Export and Print only record what was
+' asked of them.
 
 Namespace SCVIEWERLib
 
@@ -291,34 +292,164 @@ Namespace AxSCVIEWERLib
                               m_sFileName, m_nCurrentPage + 1, PrintFitToPaper, PrintCenterOnPaper, UseDefaultPrinter)
         End Sub
 
-        ' Markup and measuring: kept, not yet acted on.
+        ''' <summary>One markup element; its box is in world units.</summary>
+        Private Class MarkupElement
+            Public TypeName As String
+            Public Layer As Integer
+            Public Page As Integer
+            Public Box As RectangleF
+            Public Text As String
+            Public DrawColor As Color
+            Public FillColor As Color
+            Public LineWidth As Double
+            Public Transparent As Boolean
+        End Class
+
+        ''' <summary>The names of Form1's enumMarkupElements values 0 to 24, as the markup XML writes them.</summary>
+        Private Shared ReadOnly MarkupTypeNames As String() = {"Line", "Freehand", "Rectangle", "Ellipse", "Polygon", "Arrow", "Text", "Image", "Arrow Text", "Revision Cloud", "Note", "Wave", "Rubber Stamp", "Eraser", "Rectangle Eraser", "Polygon Eraser", "Dimension Line", "Area Measurement", "Polyline", "Symbol", "Circle", "Counter", "Measure Line", "Measure Polyline", "Highlighter"}
+
         Public Property MarkupDrawColor As Color
         Public Property MarkupFillColor As Color
         Public Property MarkupLineWidth As Double
         Public Property MarkupTransparency As Boolean
+
+        ''' <summary>In the order they were added, which is the order of undoing.</summary>
+        Private ReadOnly m_elements As New List(Of MarkupElement)
+        Private m_selected As MarkupElement
+        ''' <summary>The element type the next drag adds, or -1.</summary>
+        Private m_nDrawElement As Integer = -1
+        Private m_eMouseAction As SCVIEWERLib.enumMouseAction
+        ''' <summary>The corners of the area being measured, in world units.</summary>
+        Private ReadOnly m_corners As New List(Of PointF)
+        ''' <summary>Real length per drawing millimetre, set by calibrating.</summary>
+        Private m_dCalibration As Double = 1.0
+
+        Private ReadOnly Property UnitsPerMm As Double
+            Get
+                Return UnitsPerInch / 25.4
+            End Get
+        End Property
+
         Public ReadOnly Property MarkupCanUndo As Integer
-
-        Public Sub MarkupDrawElement(ByVal type As Integer)
-        End Sub
-
-        Public Sub MarkupCreateFromXML(ByVal xml As String)
-        End Sub
+            Get
+                Return m_elements.Count
+            End Get
+        End Property
 
         Public Sub MarkupUndo(ByVal param As Integer)
+            m_elements.RemoveAt(m_elements.Count - 1)
+            Invalidate()
         End Sub
 
-        Public Sub MarkupSave(ByVal fileName As String, ByVal param As Integer)
-        End Sub
-
-        Public Sub MarkupShowLayerDialog(ByVal hwnd As Integer)
+        Public Sub MarkupDrawElement(ByVal type As Integer)
+            m_nDrawElement = type
         End Sub
 
         Public Sub SetMouseAction(ByVal action As SCVIEWERLib.enumMouseAction)
+            m_eMouseAction = action
+            m_nDrawElement = -1
+            m_corners.Clear()
+        End Sub
+
+        Public Sub MarkupCreateFromXML(ByVal xml As String)
+            For Each element As XElement In XDocument.Parse(xml).Root.<Elements>.<Element>
+                Dim boundary As XElement = element.<boundary>.Single()
+                m_elements.Add(New MarkupElement With {
+                    .TypeName = element.<type>.Value,
+                    .Layer = CInt(element.<layer>.Value),
+                    .Page = CInt(element.<page>.Value),
+                    .Box = WorldBox(New PointF(CSng(CDbl(boundary.@x1) * UnitsPerMm), CSng(CDbl(boundary.@y1) * UnitsPerMm)),
+                                    New PointF(CSng(CDbl(boundary.@x2) * UnitsPerMm), CSng(CDbl(boundary.@y2) * UnitsPerMm))),
+                    .Text = element.<text>.Value,
+                    .DrawColor = ColorTranslator.FromHtml(element.<textcolor>.Value),
+                    .FillColor = ColorTranslator.FromHtml(element.<backcolor>.Value),
+                    .LineWidth = CDbl(element.<linewidth>.Value),
+                    .Transparent = element.<transparent>.Any()})
+            Next
+            Invalidate()
+        End Sub
+
+        ''' <summary>Writes every element in the XML that MarkupCreateFromXML reads, in mm.</summary>
+        Public Sub MarkupSave(ByVal fileName As String, ByVal param As Integer)
+            If String.IsNullOrEmpty(fileName) Then Return
+            Dim mm = Function(value As Single) (value / UnitsPerMm).ToString()
+            ' As #RRGGBB, also where Mono would write a colour's name.
+            Dim hex = Function(c As Color) ColorTranslator.ToHtml(Color.FromArgb(c.ToArgb()))
+            Dim document As XDocument =
+                <?xml version="1.0" encoding="UTF-8"?>
+                <SCMarkupFormat><Header><Unit>mm</Unit></Header><Elements>\r\n<%= From m In m_elements Select
+                    <Element>\r\n<type><%= m.TypeName %></type><layer><%= m.Layer %></layer><page><%= m.Page %></page>
+                        <boundary x1=<%= mm(m.Box.Left) %> y1=<%= mm(m.Box.Top) %> x2=<%= mm(m.Box.Right) %> y2=<%= mm(m.Box.Bottom) %>/>
+                        <text><%= m.Text %></text><textcolor><%= hex(m.DrawColor) %></textcolor>
+                        <backcolor><%= hex(m.FillColor) %></backcolor><linewidth><%= m.LineWidth.ToString() %></linewidth>
+                        <%= If(m.Transparent, <transparent/>, Nothing) %></Element> %></Elements></SCMarkupFormat>
+            document.Save(fileName)
+        End Sub
+
+        Public Sub MarkupShowLayerDialog(ByVal hwnd As Integer)
+            Dim layers As New ListBox With {.Height = 120}
+            For Each layer In m_elements.GroupBy(Function(m) m.Layer).OrderBy(Function(g) g.Key)
+                layers.Items.Add("Layer " & layer.Key & ": " & layer.Count() & " elements")
+            Next
+            ShowModal(Control.FromHandle(New IntPtr(hwnd)), "Markup Layers", layers)
+        End Sub
+
+        ''' <summary>A small modal window with one control above an OK button; True when closed with OK.</summary>
+        Private Shared Function ShowModal(ByVal owner As IWin32Window, ByVal title As String, ByVal content As Control) As Boolean
+            Using dialog As New Form With {.Text = title, .FormBorderStyle = FormBorderStyle.FixedDialog, .MinimizeBox = False, .MaximizeBox = False,
+                                           .StartPosition = FormStartPosition.CenterParent, .ClientSize = New Size(300, content.Height + 30)}
+                Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
+                content.Dock = DockStyle.Top
+                dialog.Controls.Add(content)
+                dialog.Controls.Add(ok)
+                dialog.AcceptButton = ok
+                Return dialog.ShowDialog(owner) = DialogResult.OK
+            End Using
+        End Function
+
+        Private Shared Function WorldBox(ByVal a As PointF, ByVal b As PointF) As RectangleF
+            Return RectangleF.FromLTRB(Math.Min(a.X, b.X), Math.Min(a.Y, b.Y), Math.Max(a.X, b.X), Math.Max(a.Y, b.Y))
+        End Function
+
+        ''' <summary>A world distance in drawing millimetres, or in real units once calibrated.</summary>
+        Private Function Measured(ByVal a As PointF, ByVal b As PointF) As Double
+            Return Math.Sqrt((b.X - a.X) ^ 2 + (b.Y - a.Y) ^ 2) / UnitsPerMm * m_dCalibration
+        End Function
+
+        Private Sub RaiseMeasuredValue(ByVal type As Integer, ByVal length As Double)
+            RaiseEvent MeasuredValue(Me, New _DScviewerEvents_MeasuredValueEvent With {.mesureType = type, .length = length})
         End Sub
 
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
             MyBase.OnMouseDown(e)
-            If e.Button = MouseButtons.Left Then m_ptPress = e.Location
+            If e.Button <> MouseButtons.Left Then Return
+            m_ptPress = e.Location
+            If m_bZoomWindow OrElse m_nDrawElement >= 0 Then Return
+            Dim pt As PointF = ToWorld(e.Location)
+            If m_eMouseAction = SCVIEWERLib.enumMouseAction.MeasureAreaMouseAction Then
+                m_corners.Add(pt)
+            ElseIf m_eMouseAction = SCVIEWERLib.enumMouseAction.SelectMarkupMouseAction Then
+                m_selected = m_elements.LastOrDefault(Function(m) m.Page = m_nCurrentPage AndAlso m.Box.Contains(pt))
+                Invalidate()
+            End If
+        End Sub
+
+        Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+            MyBase.OnMouseMove(e)
+            If m_bZoomWindow OrElse m_nDrawElement >= 0 Then Return
+            Dim pt As PointF = ToWorld(e.Location)
+            If m_eMouseAction = SCVIEWERLib.enumMouseAction.MeasureMouseAction AndAlso m_ptPress.HasValue Then
+                RaiseMeasuredValue(1, Measured(ToWorld(m_ptPress.Value), pt))
+            ElseIf m_eMouseAction = SCVIEWERLib.enumMouseAction.MeasureAreaMouseAction AndAlso m_corners.Count > 0 Then
+                ' The shoelace formula over the corners and the pointer.
+                Dim corners As New List(Of PointF)(m_corners) From {pt}
+                Dim twice As Double = 0
+                For i As Integer = 0 To corners.Count - 1
+                    Dim a As PointF = corners(i), b As PointF = corners((i + 1) Mod corners.Count)
+                    twice += CDbl(a.X) * b.Y - CDbl(b.X) * a.Y
+                Next
+                RaiseMeasuredValue(0, Math.Abs(twice) / 2 / UnitsPerMm ^ 2 * m_dCalibration ^ 2)
+            End If
         End Sub
 
         Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
@@ -331,8 +462,34 @@ Namespace AxSCVIEWERLib
                 m_bZoomWindow = False
                 m_ptCentre = ToWorld(New PointF((press.X + e.X) / 2.0F, (press.Y + e.Y) / 2.0F))
                 m_dScale *= Math.Min(Width / Math.Max(1, Math.Abs(e.X - press.X)), Height / Math.Max(1, Math.Abs(e.Y - press.Y)))
-                Invalidate()
+            ElseIf m_nDrawElement >= 0 Then
+                m_elements.Add(New MarkupElement With {
+                    .TypeName = If(m_nDrawElement < MarkupTypeNames.Length, MarkupTypeNames(m_nDrawElement), m_nDrawElement.ToString()),
+                    .Page = m_nCurrentPage,
+                    .Box = WorldBox(ToWorld(press), ToWorld(e.Location)),
+                    .DrawColor = MarkupDrawColor,
+                    .FillColor = MarkupFillColor,
+                    .LineWidth = MarkupLineWidth,
+                    .Transparent = MarkupTransparency})
+                m_nDrawElement = -1
+            ElseIf m_eMouseAction = SCVIEWERLib.enumMouseAction.MeasureMouseAction Then
+                RaiseEvent MeasureComplete(Me, New _DScviewerEvents_MeasureCompleteEvent())
+            ElseIf m_eMouseAction = SCVIEWERLib.enumMouseAction.CalibrateMouseAction Then
+                Dim drawn As Double = Measured(ToWorld(press), ToWorld(e.Location)) / m_dCalibration
+                Dim answer As New TextBox()
+                Dim real As Double
+                If ShowModal(Me, "Real length of the line", answer) AndAlso Double.TryParse(answer.Text, real) AndAlso real > 0 AndAlso drawn > 0 Then
+                    m_dCalibration = real / drawn
+                End If
             End If
+            Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
+            MyBase.OnMouseDoubleClick(e)
+            If m_eMouseAction <> SCVIEWERLib.enumMouseAction.MeasureAreaMouseAction Then Return
+            m_corners.Clear()
+            RaiseEvent MeasureComplete(Me, New _DScviewerEvents_MeasureCompleteEvent())
         End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
@@ -345,14 +502,32 @@ Namespace AxSCVIEWERLib
             If m_oImage IsNot Nothing Then
                 e.Graphics.DrawImage(m_oImage, corners)
             Else
-                Using sheetPath As New GraphicsPath()
-                    sheetPath.AddRectangle(New RectangleF(0, 0, sheet.Width, sheet.Height))
-                    sheetPath.Transform(ViewMatrix())
-                    e.Graphics.FillPath(Brushes.White, sheetPath)
-                End Using
+                e.Graphics.FillPath(Brushes.White, ScreenPath(New RectangleF(0, 0, sheet.Width, sheet.Height), False))
                 e.Graphics.DrawString(Path.GetFileName(m_sFileName), Font, Brushes.Black, corners(0))
             End If
+
+            For Each m As MarkupElement In m_elements.Where(Function(x) x.Page = m_nCurrentPage)
+                Using outline As GraphicsPath = ScreenPath(m.Box, m.TypeName = "Ellipse" OrElse m.TypeName = "Circle"),
+                      fill As New SolidBrush(Color.FromArgb(If(m.Transparent, 96, 255), m.FillColor)),
+                      pen As New Pen(m.DrawColor, CSng(Math.Max(1, m.LineWidth * UnitsPerMm * m_dScale))),
+                      ink As New SolidBrush(m.DrawColor),
+                      highlight As New Pen(SystemColors.Highlight, 3) With {.DashStyle = DashStyle.Dash},
+                      centred As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+                    e.Graphics.FillPath(fill, outline)
+                    e.Graphics.DrawPath(pen, outline)
+                    If Not String.IsNullOrEmpty(m.Text) Then e.Graphics.DrawString(m.Text, Font, ink, outline.GetBounds(), centred)
+                    If m Is m_selected Then e.Graphics.DrawPath(highlight, outline)
+                End Using
+            Next
         End Sub
+
+        ''' <summary>A world box, or the ellipse in it, on the screen.</summary>
+        Private Function ScreenPath(ByVal box As RectangleF, ByVal ellipse As Boolean) As GraphicsPath
+            Dim result As New GraphicsPath()
+            If ellipse Then result.AddEllipse(box) Else result.AddRectangle(box)
+            result.Transform(ViewMatrix())
+            Return result
+        End Function
 
     End Class
 
