@@ -192,16 +192,20 @@ Namespace AxSCVIEWERLib
             If starts("srcdocid:") OrElse starts("rtype:") Then Return FileFormat.Cals
             head = head.TrimStart()
             If Regex.IsMatch(head, "^(\x1B|IN;|BP)") Then Return FileFormat.HPGL
-            If Regex.IsMatch(head, "^(G\d|[XYD][+-]?\d)") Then
-                Return If(Regex.IsMatch(head, "%(FS|MO)"), FileFormat.Gerber274X, FileFormat.Gerber274D)
-            End If
-            If Regex.IsMatch(head, "^%(FS|MO)") Then Return FileFormat.Gerber274X
+            If Regex.IsMatch(head, "^(%|G\d|[XYD][+-]?\d)") AndAlso Regex.IsMatch(head, "%(FS|MO)") Then Return FileFormat.Gerber274X
+            If Regex.IsMatch(head, "^(G\d|[XYD][+-]?\d)") Then Return FileFormat.Gerber274D
             Return FileFormat.None
         End Function
 
         Private ReadOnly Property UnitsPerInch As Double
             Get
                 Return If(m_eFormat = FileFormat.Gerber274D OrElse m_eFormat = FileFormat.Gerber274X, 10000.0, 1016.0)
+            End Get
+        End Property
+
+        Private ReadOnly Property UnitsPerMm As Double
+            Get
+                Return UnitsPerInch / 25.4
             End Get
         End Property
 
@@ -214,7 +218,7 @@ Namespace AxSCVIEWERLib
                 If m_oImage IsNot Nothing Then
                     Return New SizeF(CSng(m_oImage.Width / m_oImage.HorizontalResolution * UnitsPerInch), CSng(m_oImage.Height / m_oImage.VerticalResolution * UnitsPerInch))
                 End If
-                Return New SizeF(CSng(297 / 25.4 * UnitsPerInch), CSng(210 / 25.4 * UnitsPerInch))
+                Return New SizeF(CSng(297 * UnitsPerMm), CSng(210 * UnitsPerMm))
             End Get
         End Property
 
@@ -249,15 +253,11 @@ Namespace AxSCVIEWERLib
             Dim w As Double = Math.Abs(sheet.Width * Math.Cos(angle)) + Math.Abs(sheet.Height * Math.Sin(angle))
             Dim h As Double = Math.Abs(sheet.Width * Math.Sin(angle)) + Math.Abs(sheet.Height * Math.Cos(angle))
             Select Case zoomType
-                Case SCVIEWERLib.enumZoomType.ZM_ALL
+                Case SCVIEWERLib.enumZoomType.ZM_ALL, SCVIEWERLib.enumZoomType.ZM_WIDTH, SCVIEWERLib.enumZoomType.ZM_HEIGHT
                     m_ptCentre = New PointF(sheet.Width / 2, sheet.Height / 2)
-                    m_dScale = Math.Min(Width / w, Height / h)
-                Case SCVIEWERLib.enumZoomType.ZM_WIDTH
-                    m_ptCentre = New PointF(sheet.Width / 2, sheet.Height / 2)
-                    m_dScale = Width / w
-                Case SCVIEWERLib.enumZoomType.ZM_HEIGHT
-                    m_ptCentre = New PointF(sheet.Width / 2, sheet.Height / 2)
-                    m_dScale = Height / h
+                    Dim fitWidth As Double = Width / w, fitHeight As Double = Height / h
+                    m_dScale = If(zoomType = SCVIEWERLib.enumZoomType.ZM_WIDTH, fitWidth,
+                                  If(zoomType = SCVIEWERLib.enumZoomType.ZM_HEIGHT, fitHeight, Math.Min(fitWidth, fitHeight)))
                 Case SCVIEWERLib.enumZoomType.ZM_RATIO
                     m_dScale = If(m_oImage IsNot Nothing, m_oImage.HorizontalResolution, 96.0) / UnitsPerInch
                 Case SCVIEWERLib.enumZoomType.ZM_ZOOMIN
@@ -323,12 +323,6 @@ Namespace AxSCVIEWERLib
         Private ReadOnly m_corners As New List(Of PointF)
         ''' <summary>Real length per drawing millimetre, set by calibrating.</summary>
         Private m_dCalibration As Double = 1.0
-
-        Private ReadOnly Property UnitsPerMm As Double
-            Get
-                Return UnitsPerInch / 25.4
-            End Get
-        End Property
 
         Public ReadOnly Property MarkupCanUndo As Integer
             Get
