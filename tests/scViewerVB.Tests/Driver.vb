@@ -1,8 +1,8 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts Form1 for each test, and drives it as a user does: clicks, mouse
-''' moves on the viewer and answers to the dialogs that open.
+''' Starts Form1 for each test, and drives it as a user does: clicks, mouse moves on the viewer
+''' and answers to the dialogs that open.
 ''' </summary>
 Public MustInherit Class Driver
     Implements IDisposable
