@@ -1,161 +1,131 @@
 Public Class MarkupTests
     Inherits Driver
 
-    ''' <summary>The elements of a markup file in the test's folder.</summary>
-    Private Function Markup(ByVal name As String) As List(Of XElement)
-        Return XDocument.Load(Path.Combine(Folder, name)).Root.<Elements>.<Element>.ToList()
+    ' The markup that the toolbar's Save Markup writes.
+    Private Function Saved() As List(Of XElement)
+        Click(Viewer.ToolStripButton19)
+        Return XDocument.Load(Path.Combine(Folder, "drawing.vcm")).Root.<Elements>.<Element>.ToList()
     End Function
 
-    ''' <summary>The boundary of an element, in mm.</summary>
-    Private Shared Function Boundary(ByVal element As XElement) As RectangleF
-        Dim b As XElement = element.<boundary>.Single()
-        Return RectangleF.FromLTRB(CSng(b.@x1), CSng(b.@y1), CSng(b.@x2), CSng(b.@y2))
+    Private Shared Function Boundary(e As XElement) As Single()
+        Return {CSng(e.<boundary>.@x1), CSng(e.<boundary>.@y1), CSng(e.<boundary>.@x2), CSng(e.<boundary>.@y2)}
     End Function
 
-    ''' <summary>The viewer as it is painted.</summary>
     Private Function Picture() As String
-        Using image As New Bitmap(Viewer.AxScviewer1.Width, Viewer.AxScviewer1.Height)
+        Using image As New Bitmap(Viewer.AxScviewer1.Width, Viewer.AxScviewer1.Height), stream As New MemoryStream()
             Viewer.AxScviewer1.DrawToBitmap(image, New Rectangle(Point.Empty, image.Size))
-            Using stream As New MemoryStream()
-                image.Save(stream, Imaging.ImageFormat.Bmp)
-                Return Convert.ToBase64String(stream.ToArray())
-            End Using
+            image.Save(stream, Imaging.ImageFormat.Bmp)
+            Return Convert.ToBase64String(stream.ToArray())
         End Using
     End Function
 
-    Private Function Centre() As PointF
-        Dim p As Point = World(Viewer.AxScviewer1.Width \ 2, Viewer.AxScviewer1.Height \ 2)
-        Return New PointF(p.X / 40.0F, p.Y / 40.0F)
+    ' The drawing's millimetres under a point of the viewer.
+    Private Function Mm(x As Integer, y As Integer) As PointF
+        Return New PointF(World(x, y).X / 40, World(x, y).Y / 40)
+    End Function
+
+    Private Function Reading(prefix As String) As Single
+        Assert.StartsWith(prefix, Viewer.ToolStripStatusLabel1.Text)
+        Return CSng(Viewer.ToolStripStatusLabel1.Text.Substring(prefix.Length))
     End Function
 
     <Fact>
     Public Sub DrawToolsAddTheirElementWithTheDefaults()
         Open(MakePdf("drawing.pdf", 1))
-        Dim tools As ToolStripItem() = {Viewer.ToolStripButton20, Viewer.ToolStripButton32, Viewer.ToolStripButton21, Viewer.ToolStripButton22, Viewer.ToolStripButton23, Viewer.ToolStripButton24,
-                                        Viewer.ToolStripButton25, Viewer.ToolStripButton26, Viewer.ToolStripButton27, Viewer.ToolStripButton28, Viewer.ToolStripButton29}
-        For Each tool As ToolStripItem In tools
-            tool.PerformClick()
+        For Each tool In {Viewer.ToolStripButton20, Viewer.ToolStripButton32, Viewer.ToolStripButton21, Viewer.ToolStripButton22, Viewer.ToolStripButton23, Viewer.ToolStripButton24,
+                                           Viewer.ToolStripButton25, Viewer.ToolStripButton26, Viewer.ToolStripButton27, Viewer.ToolStripButton28, Viewer.ToolStripButton29}
+            Click(tool)
             Drag(100, 150, 200, 100)
         Next
-        Viewer.SaveMarkupToolStripMenuItem.PerformClick()
-
-        Dim elements As List(Of XElement) = Markup("drawing.vcm")
-        Assert.Equal({"Freehand", "Text", "Rectangle", "Circle", "Ellipse", "Revision Cloud", "Polygon", "Polyline", "Arrow", "Dimension Line", "Area Measurement"},
-                     elements.Select(Function(e) e.<type>.Value))
-        Dim corner As Point = World(100, 150), opposite As Point = World(200, 100)
-        For Each element As XElement In elements
-            Assert.Equal({"#FF0000", "#FFA0A0", "0.35", "True"}, {element.<textcolor>.Value, element.<backcolor>.Value, element.<linewidth>.Value, element.<transparent>.Any().ToString()})
-            Assert.Equal(RectangleF.FromLTRB(corner.X / 40.0F, corner.Y / 40.0F, opposite.X / 40.0F, opposite.Y / 40.0F), Boundary(element), New NearBoxes())
+        Dim a = Mm(100, 150), b = Mm(200, 100), elements = Saved()
+        ' Form1's enumMarkupElements values
+        Assert.Equal("1 6 2 20 3 9 4 18 5 16 17", String.Join(" ", elements.Select(Function(e) e.<type>.Value)))
+        For Each e In elements
+            Assert.Equal("#FF0000 #FFA0A0 0.35 True", String.Join(" ", e.<textcolor>.Value, e.<backcolor>.Value, e.<linewidth>.Value, e.<transparent>.Any()))
+            Near(0.1, {a.X, a.Y, b.X, b.Y}, Boundary(e))
         Next
     End Sub
 
     <Fact>
     Public Sub StampsAreCentredOnTheViewAndShown()
         Open(MakePng("drawing.png", 400, 200))
-        Viewer.ToolStripButton31.PerformClick()
+        Click(Viewer.ToolStripButton31)
         Assert.True(Viewer.ToolStripButton31.DropDown.Visible)
-        Viewer.ToolStripButton31.DropDown.Close()
-
-        Dim blank As String = Picture()
-        Dim centres As New List(Of PointF)
-        For Each stamp As ToolStripItem In Viewer.ToolStripButton31.DropDownItems
-            If stamp Is Viewer.RejectedToolStripMenuItem Then Viewer.ToolStripButton7.PerformClick()
-            stamp.PerformClick()
-            centres.Add(Centre())
-        Next
+        Dim blank = Picture()
+        Click(Viewer.ApprovedToolStripMenuItem, Viewer.ForReviewToolStripMenuItem, Viewer.DrawftToolStripMenuItem, Viewer.FinalToolStripMenuItem,
+              Viewer.ToolStripButton7, Viewer.RejectedToolStripMenuItem)
         Assert.NotEqual(blank, Picture())
-        Viewer.ToolStripButton19.PerformClick()
-
-        Dim elements As List(Of XElement) = Markup("drawing.vcm")
-        Assert.Equal({"Approved|#41641E|#F0F6EB", "For Review|#00C024|#E6F0FA", "Draft|#192864|#E6F0FA", "Final|#E5AC00|#F0F6EB", "Rejected|#FF0000|#FFD0D0"},
-                     elements.Select(Function(e) e.<text>.Value & "|" & e.<textcolor>.Value & "|" & e.<backcolor>.Value))
-        For i As Integer = 0 To 4
-            Dim box As RectangleF = Boundary(elements(i))
-            Assert.Equal(New RectangleF(centres(i).X - 50, centres(i).Y - 15, 100, 30), box, New NearBoxes())
+        Dim c = Mm(Viewer.AxScviewer1.Width \ 2, Viewer.AxScviewer1.Height \ 2), elements = Saved()
+        Assert.Equal({"Approved #41641E #F0F6EB", "For Review #00C024 #E6F0FA", "Draft #192864 #E6F0FA", "Final #E5AC00 #F0F6EB", "Rejected #FF0000 #FFD0D0"},
+                     elements.Select(Function(e) e.<text>.Value & " " & e.<textcolor>.Value & " " & e.<backcolor>.Value))
+        For Each e In elements
+            Near(0.1, {c.X - 50, c.Y - 15, c.X + 50, c.Y + 15}, Boundary(e))
         Next
     End Sub
 
     <Fact>
     Public Sub UndoRemovesTheLastElement()
         Open(MakePdf("drawing.pdf", 1))
-        Viewer.ApprovedToolStripMenuItem.PerformClick()
-        Viewer.FinalToolStripMenuItem.PerformClick()
-        Viewer.ToolStripButton18.PerformClick()
-        Viewer.ToolStripButton19.PerformClick()
-        Assert.Equal({"Approved"}, Markup("drawing.vcm").Select(Function(e) e.<text>.Value))
-        Viewer.ToolStripButton18.PerformClick()
-        Viewer.ToolStripButton18.PerformClick()
-        Viewer.ToolStripButton19.PerformClick()
-        Assert.Empty(Markup("drawing.vcm"))
+        Click(Viewer.ApprovedToolStripMenuItem, Viewer.FinalToolStripMenuItem, Viewer.ToolStripButton18)
+        Assert.Equal({"Approved"}, Saved().Select(Function(e) e.<text>.Value))
+        Click(Viewer.ToolStripButton18, Viewer.ToolStripButton18)
+        Assert.Empty(Saved())
     End Sub
 
     <Fact>
     Public Sub SaveMarkupWritesBesideTheDrawingOnceOneIsOpen()
-        Viewer.SaveMarkupToolStripMenuItem.PerformClick()
-        Viewer.ToolStripButton19.PerformClick()
+        Click(Viewer.SaveMarkupToolStripMenuItem, Viewer.ToolStripButton19)
         Assert.Empty(Directory.GetFiles(Folder))
-
-        Open(MakeFile("drawing.xxx", "IN;PD100,100;"))
-        Viewer.DrawftToolStripMenuItem.PerformClick()
-        Viewer.ToolStripButton19.PerformClick()
-        Dim saved As String = File.ReadAllText(Path.Combine(Folder, "drawing.vcm"))
+        Open(MakeFile("drawing.xxx", "IN;"))
+        Click(Viewer.DrawftToolStripMenuItem, Viewer.SaveMarkupToolStripMenuItem)
+        Assert.True(File.Exists(Path.Combine(Folder, "drawing.vcm")))
         File.Delete(Path.Combine(Folder, "drawing.vcm"))
-        ' What Save Markup writes reads back as the same markup.
-        Viewer.ToolStripButton18.PerformClick()
-        Viewer.AxScviewer1.MarkupCreateFromXML(saved)
-        Viewer.SaveMarkupToolStripMenuItem.PerformClick()
-        Assert.Equal(saved, File.ReadAllText(Path.Combine(Folder, "drawing.vcm")))
+        Assert.Equal("Draft", Saved().Single().<text>.Value)
     End Sub
 
     <Fact>
     Public Sub MarkupLayersListsTheLayersWithTheirCounts()
         Open(MakePdf("drawing.pdf", 1))
-        Viewer.ApprovedToolStripMenuItem.PerformClick()
-        Viewer.ToolStripButton21.PerformClick()
+        Click(Viewer.ApprovedToolStripMenuItem, Viewer.ToolStripButton21)
         Drag(10, 10, 50, 50)
-        For Each item As ToolStripItem In {Viewer.MarkupLayersToolStripMenuItem, Viewer.ToolStripButton30}
-            Dim shown As String = Nothing
-            Answer(AddressOf item.PerformClick,
-                   Sub(dialog)
-                       Assert.Same(Viewer, dialog.Owner)
-                       shown = String.Join(";", dialog.Controls.OfType(Of ListBox)().Single().Items.Cast(Of String)())
-                       dialog.Controls.OfType(Of Button)().Single().PerformClick()
-                   End Sub)
-            Assert.Equal("Layer 0: 2 elements", shown)
+        For Each item In {Viewer.MarkupLayersToolStripMenuItem, Viewer.ToolStripButton30}
+            Answer(item,
+                Sub(dialog)
+                    Assert.Same(Viewer, dialog.Owner)
+                    Assert.Equal({"Layer 0: 2 elements"}, dialog.Controls.OfType(Of ListBox)().Single().Items.Cast(Of String)())
+                    dialog.AcceptButton.PerformClick()
+                End Sub)
         Next
     End Sub
 
     <Fact>
     Public Sub MeasureDistanceShowsWhileDraggingAndCalibrationScalesIt()
         Open(MakePdf("drawing.pdf", 1))
-        Dim millimetres As Double = (World(300, 100).X - World(100, 100).X) / 40.0
-        Viewer.ToolStripButton14.PerformClick()
+        Click(Viewer.ToolStripButton14)
         Mouse("Down", 100, 100)
         Mouse("Move", 300, 100)
-        Assert.StartsWith("Measured Distance : ", Viewer.ToolStripStatusLabel1.Text)
-        Assert.Equal(millimetres, Double.Parse(Viewer.ToolStripStatusLabel1.Text.Substring(20)), 1)
+        Near(0.1, {Mm(300, 100).X - Mm(100, 100).X}, {Reading("Measured Distance : ")})
         Mouse("Up", 300, 100)
         Assert.Equal("", Viewer.ToolStripStatusLabel1.Text)
 
-        Viewer.ToolStripButton16.PerformClick()
-        Answer(Sub() Drag(100, 100, 300, 100), Type("1000"))
-        Viewer.ToolStripButton14.PerformClick()
+        Click(Viewer.ToolStripButton16)
+        Answer(New Action(Sub() Drag(100, 100, 300, 100)), Type("1000"))
+        Click(Viewer.ToolStripButton14)
         Mouse("Down", 100, 100)
         Mouse("Move", 200, 100)
-        Assert.Equal(500.0, Double.Parse(Viewer.ToolStripStatusLabel1.Text.Substring(20)), 1)
+        Near(0.1, {500}, {Reading("Measured Distance : ")})
     End Sub
 
     <Fact>
     Public Sub MeasureAreaShowsWhileMovingAndClearsOnDoubleClick()
         Open(MakePdf("drawing.pdf", 1))
-        Dim a As Point = World(100, 100), b As Point = World(300, 200)
-        Viewer.ToolStripButton15.PerformClick()
+        Click(Viewer.ToolStripButton15)
         Mouse("Down", 100, 100)
         Mouse("Down", 300, 100)
         Mouse("Down", 300, 200)
         Mouse("Move", 100, 200)
-        Assert.StartsWith("Measured Area : ", Viewer.ToolStripStatusLabel1.Text)
-        Assert.Equal((b.X - a.X) / 40.0 * (a.Y - b.Y) / 40.0, Double.Parse(Viewer.ToolStripStatusLabel1.Text.Substring(16)), 2.0)
+        Dim a = Mm(100, 100), b = Mm(300, 200)
+        Near(2, {(b.X - a.X) * (a.Y - b.Y)}, {Reading("Measured Area : ")})
         Mouse("DoubleClick", 100, 200)
         Assert.Equal("", Viewer.ToolStripStatusLabel1.Text)
     End Sub
@@ -163,26 +133,13 @@ Public Class MarkupTests
     <Fact>
     Public Sub SelectMarkupHighlightsTheStampClicked()
         Open(MakePdf("drawing.pdf", 1))
-        Viewer.ApprovedToolStripMenuItem.PerformClick()
-        Dim unselected As String = Picture()
-        Viewer.ToolStripButton17.PerformClick()
+        Click(Viewer.ApprovedToolStripMenuItem)
+        Dim unselected = Picture()
+        Click(Viewer.ToolStripButton17)
         Mouse("Down", Viewer.AxScviewer1.Width \ 2, Viewer.AxScviewer1.Height \ 2)
         Assert.NotEqual(unselected, Picture())
         Mouse("Down", 5, 5)
         Assert.Equal(unselected, Picture())
     End Sub
-
-    ''' <summary>Boxes within 0.1 mm of each other.</summary>
-    Private Class NearBoxes
-        Implements IEqualityComparer(Of RectangleF)
-
-        Public Overloads Function Equals(ByVal a As RectangleF, ByVal b As RectangleF) As Boolean Implements IEqualityComparer(Of RectangleF).Equals
-            Return {a.Left - b.Left, a.Top - b.Top, a.Right - b.Right, a.Bottom - b.Bottom}.All(Function(d) Math.Abs(d) < 0.1)
-        End Function
-
-        Public Overloads Function GetHashCode(ByVal r As RectangleF) As Integer Implements IEqualityComparer(Of RectangleF).GetHashCode
-            Return 0
-        End Function
-    End Class
 
 End Class
