@@ -202,9 +202,14 @@ Public Class AxScviewer
     Private ReadOnly Property SheetSize As SizeF
         Get
             If m_oImage Is Nothing Then Return New SizeF(CSng(297 * UnitsPerMm), CSng(210 * UnitsPerMm))
-            Return New SizeF(CSng(m_oImage.Width / m_oImage.HorizontalResolution * 25.4 * UnitsPerMm), CSng(m_oImage.Height / m_oImage.VerticalResolution * 25.4 * UnitsPerMm))
+            Return New SizeF(CSng(m_oImage.Width / Dpi(m_oImage.HorizontalResolution) * 25.4 * UnitsPerMm), CSng(m_oImage.Height / Dpi(m_oImage.VerticalResolution) * 25.4 * UnitsPerMm))
         End Get
     End Property
+
+    ' A raster that gives no resolution (System.Drawing then reads 0) is taken at 96 dots per inch.
+    Private Shared Function Dpi(resolution As Single) As Double
+        Return If(resolution > 0, resolution, 96.0)
+    End Function
 
     ' World to screen.
     Private Function ViewMatrix() As Matrix
@@ -242,7 +247,7 @@ Public Class AxScviewer
                 m_dScale = If(zoomType = enumZoomType.ZM_WIDTH, fitWidth,
                               If(zoomType = enumZoomType.ZM_HEIGHT, fitHeight, Math.Min(fitWidth, fitHeight)))
             Case enumZoomType.ZM_RATIO
-                m_dScale = If(m_oImage IsNot Nothing, m_oImage.HorizontalResolution, 96.0) / 25.4 / UnitsPerMm
+                m_dScale = Dpi(If(m_oImage IsNot Nothing, m_oImage.HorizontalResolution, 0)) / 25.4 / UnitsPerMm
             Case enumZoomType.ZM_ZOOMIN
                 m_dScale *= 2
             Case enumZoomType.ZM_ZOOMOUT

@@ -33,6 +33,21 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Public Sub RasterWithoutResolutionIsTakenAt96Dpi()
+        Dim data As New MemoryStream()
+        Using image As New Bitmap(400, 200)
+            image.Save(data, Imaging.ImageFormat.Bmp)
+        End Using
+        Dim bytes = data.ToArray()
+        Array.Clear(bytes, 38, 8) ' the header's pixels per metre, across and down
+        File.WriteAllBytes(Path.Combine(Folder, "plain.bmp"), bytes)
+        Open(Path.Combine(Folder, "plain.bmp"))
+        Near(2, {2117, 1058}, View())
+        Click(Viewer.ToolStripButton6)
+        Near(2, {1016}, {World(96, 0).X - World(0, 0).X})
+    End Sub
+
+    <Fact>
     Public Sub RotateTurnsTheDrawingAndPagesStopAtTheEnds()
         Open(MakePdf("three.pdf", 3))
         Click(Viewer.ToolStripButton11)
