@@ -155,6 +155,9 @@ Public Class AxScviewer
 
         m_sFileName = fileName
         m_eFormat = format
+        m_elements.Clear()
+        m_selected = Nothing
+        m_corners.Clear()
         If m_oImage IsNot Nothing Then m_oImage.Dispose()
         Try
             m_oImage = Image.FromStream(New MemoryStream(data))

@@ -81,6 +81,8 @@ Public Class MarkupTests
         Assert.True(File.Exists(Path.Combine(Folder, "drawing.vcm")))
         File.Delete(Path.Combine(Folder, "drawing.vcm"))
         Assert.Equal("Draft", Saved().Single().<text>.Value)
+        Open(MakePng("drawing.png", 400, 200))
+        Assert.Empty(Saved())
     End Sub
 
     <Fact>
