@@ -233,11 +233,13 @@ Public Class Form1
         ' Lets Enter submit the password.
         prompt.AcceptButton = buttonOk
 
+        ' A form shown with ShowDialog is only hidden when closed, so it is disposed here.
+        Dim answer As String = ""
         If prompt.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Return passwordBox.Text
-        Else
-            Return ""
+            answer = passwordBox.Text
         End If
+        prompt.Dispose()
+        Return answer
     End Function
 
     Private Sub OpenToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click
@@ -289,11 +291,15 @@ Public Class Form1
         OpenFileDialog1.FilterIndex = 1
         Dim res As DialogResult = OpenFileDialog1.ShowDialog()
         If (res = DialogResult.OK) Then
-            ' Unlike OpenFile, this path leaves m_eLoadedFormat and the format label as they were.
             m_sLoadedFileName = OpenFileDialog1.FileName
             'need to set the config key before loading the PDF as vector
             AxScviewer1.SetConfigValue(7, 1)
             AxScviewer1.LoadPDFFile(m_sLoadedFileName, 2, 0, 0)
+            ' Read back as in OpenFile; a closed password prompt leaves both as they were.
+            m_eLoadedFormat = AxScviewer1.LoadedFormatType
+            If (m_eLoadedFormat = enumFormats.formatPDF) Then
+                ToolStripStatusLabel2.Text = "Adobe PDF"
+            End If
         End If
     End Sub
 
@@ -334,10 +340,9 @@ Public Class Form1
     Private Sub ToolStripButton11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton11.Click
         'Rotate 90 Degrees Counter clockwise
         Dim originalDegrees As Double = AxScviewer1.Rotation
-        ' Wraps only once the value exceeds 360. Starting from 0, clicks give 90, 180, 270, 360,
-        ' then 0, so 360 is its own step.
+        ' Wraps at 360, so clicks from 0 give 90, 180, 270, then 0 again.
         originalDegrees += 90.0
-        If (originalDegrees > 360.0) Then
+        If (originalDegrees >= 360.0) Then
             originalDegrees = 0.0
         End If
         AxScviewer1.Rotation = originalDegrees
@@ -575,12 +580,12 @@ Public Class Form1
         dblRCy = dblCy - (dblH / 2)
         dblLCy = dblCy + (dblH / 2)
 
-        ' Double.ToString() follows the current culture, so the decimal separator in these
-        ' attributes depends on the user's regional settings.
-        csTemp = "<boundary x1='" + dblRCx.ToString() + "' "
-        csTemp = csTemp + "y1='" + dblRCy.ToString() + "' "
-        csTemp = csTemp + "x2='" + dblLCx.ToString() + "' "
-        csTemp = csTemp + "y2='" + dblLCy.ToString() + "'"
+        ' Written with the invariant culture, so the decimal separator is a point whatever the
+        ' user's regional settings.
+        csTemp = "<boundary x1='" + dblRCx.ToString(CultureInfo.InvariantCulture) + "' "
+        csTemp = csTemp + "y1='" + dblRCy.ToString(CultureInfo.InvariantCulture) + "' "
+        csTemp = csTemp + "x2='" + dblLCx.ToString(CultureInfo.InvariantCulture) + "' "
+        csTemp = csTemp + "y2='" + dblLCy.ToString(CultureInfo.InvariantCulture) + "'"
         csTemp = csTemp + "/>"
 
         csXML = csXML + csTemp

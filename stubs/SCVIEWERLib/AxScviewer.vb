@@ -297,7 +297,7 @@ Public Class AxScviewer
     Public Sub MarkupCreateFromXML(xml As String)
         For Each element In XDocument.Parse(xml).Root.<Elements>.<Element>
             Dim b = element.<boundary>.Single()
-            Dim corner = Function(x As String, y As String) New PointF(CSng(CDbl(x) * UnitsPerMm), CSng(CDbl(y) * UnitsPerMm))
+            Dim corner = Function(x As String, y As String) New PointF(CSng(Double.Parse(x, CultureInfo.InvariantCulture) * UnitsPerMm), CSng(Double.Parse(y, CultureInfo.InvariantCulture) * UnitsPerMm))
             m_elements.Add(New MarkupElement With {
                 .TypeName = element.<type>.Value, .Layer = CInt(element.<layer>.Value), .Page = CInt(element.<page>.Value),
                 .Box = WorldBox(corner(b.@x1, b.@y1), corner(b.@x2, b.@y2)), .Text = element.<text>.Value,
@@ -309,7 +309,7 @@ Public Class AxScviewer
 
     Public Sub MarkupSave(fileName As String, param As Integer)
         If String.IsNullOrEmpty(fileName) Then Return
-        Dim mm = Function(value As Single) (value / UnitsPerMm).ToString()
+        Dim mm = Function(value As Single) (value / UnitsPerMm).ToString(CultureInfo.InvariantCulture)
         ' As #RRGGBB, also where Mono would write a colour's name.
         Dim hex = Function(c As Color) ColorTranslator.ToHtml(Color.FromArgb(c.ToArgb()))
         Dim document As XDocument = <?xml version="1.0" encoding="UTF-8"?>
@@ -317,7 +317,7 @@ Public Class AxScviewer
 <Element>\r\n<type><%= m.TypeName %></type><layer><%= m.Layer %></layer><page><%= m.Page %></page>
 <boundary x1=<%= mm(m.Box.Left) %> y1=<%= mm(m.Box.Top) %> x2=<%= mm(m.Box.Right) %> y2=<%= mm(m.Box.Bottom) %>/>
 <text><%= m.Text %></text><textcolor><%= hex(m.DrawColor) %></textcolor><backcolor><%= hex(m.FillColor) %></backcolor>
-<linewidth><%= m.LineWidth.ToString() %></linewidth><%= If(m.Transparent, <transparent/>, Nothing) %></Element> %></Elements></SCMarkupFormat>
+<linewidth><%= m.LineWidth.ToString(CultureInfo.InvariantCulture) %></linewidth><%= If(m.Transparent, <transparent/>, Nothing) %></Element> %></Elements></SCMarkupFormat>
         document.Save(fileName)
     End Sub
 

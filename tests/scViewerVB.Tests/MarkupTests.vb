@@ -51,9 +51,15 @@ Public Class MarkupTests
         Open(MakePng("drawing.png", 400, 200))
         Click(Viewer.ToolStripButton31)
         Assert.True(Viewer.ToolStripButton31.DropDown.Visible)
-        Dim blank = Picture()
-        Click(Viewer.ApprovedToolStripMenuItem, Viewer.ForReviewToolStripMenuItem, Viewer.DrawftToolStripMenuItem, Viewer.FinalToolStripMenuItem,
-              Viewer.ToolStripButton7, Viewer.RejectedToolStripMenuItem)
+        Dim blank = Picture(), culture = Globalization.CultureInfo.CurrentCulture
+        ' Regional settings with a decimal comma
+        Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Click(Viewer.ApprovedToolStripMenuItem, Viewer.ForReviewToolStripMenuItem, Viewer.DrawftToolStripMenuItem, Viewer.FinalToolStripMenuItem,
+                  Viewer.ToolStripButton7, Viewer.RejectedToolStripMenuItem)
+        Finally
+            Globalization.CultureInfo.CurrentCulture = culture
+        End Try
         Assert.NotEqual(blank, Picture())
         Dim c = Mm(Viewer.AxScviewer1.Width \ 2, Viewer.AxScviewer1.Height \ 2), elements = Saved()
         Assert.Equal({"Approved #41641E #F0F6EB", "For Review #00C024 #E6F0FA", "Draft #192864 #E6F0FA", "Final #E5AC00 #F0F6EB", "Rejected #FF0000 #FFD0D0"},
