@@ -659,8 +659,7 @@ Public Class Form1
     Private Sub ToolStripButton32_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton32.Click
         'Text
         SetMarkupDefaults()
-        ' 6 is enumMarkupElements.text by position.
-        AxScviewer1.MarkupDrawElement(6)
+        AxScviewer1.MarkupDrawElement(enumMarkupElements.text)
     End Sub
 
 End Class
