@@ -76,7 +76,7 @@ Partial Class Form1
         Me.ToolStripButton31 = New System.Windows.Forms.ToolStripSplitButton()
         Me.ApprovedToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ForReviewToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.DrawftToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DraftToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FinalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RejectedToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AxScviewer1 = New AxSCVIEWERLib.AxScviewer()
@@ -484,7 +484,7 @@ Partial Class Form1
         'ToolStripButton31
         '
         Me.ToolStripButton31.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripButton31.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ApprovedToolStripMenuItem, Me.ForReviewToolStripMenuItem, Me.DrawftToolStripMenuItem, Me.FinalToolStripMenuItem, Me.RejectedToolStripMenuItem})
+        Me.ToolStripButton31.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ApprovedToolStripMenuItem, Me.ForReviewToolStripMenuItem, Me.DraftToolStripMenuItem, Me.FinalToolStripMenuItem, Me.RejectedToolStripMenuItem})
         Me.ToolStripButton31.Image = CType(resources.GetObject("ToolStripButton31.Image"), System.Drawing.Image)
         Me.ToolStripButton31.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripButton31.Name = "ToolStripButton31"
@@ -503,11 +503,11 @@ Partial Class Form1
         Me.ForReviewToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
         Me.ForReviewToolStripMenuItem.Text = "For Review"
         '
-        'DrawftToolStripMenuItem
+        'DraftToolStripMenuItem
         '
-        Me.DrawftToolStripMenuItem.Name = "DrawftToolStripMenuItem"
-        Me.DrawftToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
-        Me.DrawftToolStripMenuItem.Text = "Draft"
+        Me.DraftToolStripMenuItem.Name = "DraftToolStripMenuItem"
+        Me.DraftToolStripMenuItem.Size = New System.Drawing.Size(131, 22)
+        Me.DraftToolStripMenuItem.Text = "Draft"
         '
         'FinalToolStripMenuItem
         '
@@ -631,7 +631,7 @@ Partial Class Form1
     Friend WithEvents ToolStripButton31 As System.Windows.Forms.ToolStripSplitButton
     Friend WithEvents ApprovedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ForReviewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents DrawftToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DraftToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FinalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RejectedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip

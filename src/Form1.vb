@@ -627,7 +627,7 @@ Public Class Form1
         AddStampXML("For Review", System.Drawing.Color.FromArgb(0, 192, 36), System.Drawing.Color.FromArgb(230, 240, 250))
     End Sub
 
-    Private Sub DrawftToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DrawftToolStripMenuItem.Click
+    Private Sub DraftToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DraftToolStripMenuItem.Click
         AddStampXML("Draft", System.Drawing.Color.FromArgb(25, 40, 100), System.Drawing.Color.FromArgb(230, 240, 250))
     End Sub
 

@@ -22,7 +22,7 @@ Public Class FileTests
     Public Sub ProtectedPdfAsksForThePassword()
         Open(MakeFile("plot.plt", "IN;PD100,100;"))
         Dim locked = MakeFile("locked.pdf", "%PDF-1.4 << /Type /Page >> << /Type /Page >> << /Encrypt 9 0 R >>")
-        Click(Viewer.DrawftToolStripMenuItem)
+        Click(Viewer.DraftToolStripMenuItem)
         Answer(Viewer.OpenToolStripMenuItem, ChooseFile(locked), Sub(f) f.Close())
         Assert.Equal("HPGL/2 Plotter File 1 1", Viewer.ToolStripStatusLabel2.Text & " " & Viewer.AxScviewer1.GetNumPages() & " " & Viewer.AxScviewer1.MarkupCanUndo)
         Answer(Viewer.OpenToolStripMenuItem, ChooseFile(locked), Type("secret"))

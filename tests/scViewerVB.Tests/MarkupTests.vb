@@ -55,7 +55,7 @@ Public Class MarkupTests
         ' Regional settings with a decimal comma
         Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Try
-            Click(Viewer.ApprovedToolStripMenuItem, Viewer.ForReviewToolStripMenuItem, Viewer.DrawftToolStripMenuItem, Viewer.FinalToolStripMenuItem,
+            Click(Viewer.ApprovedToolStripMenuItem, Viewer.ForReviewToolStripMenuItem, Viewer.DraftToolStripMenuItem, Viewer.FinalToolStripMenuItem,
                   Viewer.ToolStripButton7, Viewer.RejectedToolStripMenuItem)
         Finally
             Globalization.CultureInfo.CurrentCulture = culture
@@ -83,7 +83,7 @@ Public Class MarkupTests
         Click(Viewer.SaveMarkupToolStripMenuItem, Viewer.ToolStripButton19)
         Assert.Empty(Directory.GetFiles(Folder))
         Open(MakeFile("drawing.xxx", "IN;"))
-        Click(Viewer.DrawftToolStripMenuItem, Viewer.SaveMarkupToolStripMenuItem)
+        Click(Viewer.DraftToolStripMenuItem, Viewer.SaveMarkupToolStripMenuItem)
         Assert.True(File.Exists(Path.Combine(Folder, "drawing.vcm")))
         File.Delete(Path.Combine(Folder, "drawing.vcm"))
         Assert.Equal("Draft", Saved().Single().<text>.Value)
