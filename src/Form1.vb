@@ -369,7 +369,7 @@ Public Class Form1
     End Sub
 
     Private Sub ToolStripButton14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton14.Click
-        'Distance Measurment Mode
+        'Distance Measurement Mode
         AxScviewer1.SetMouseAction(SCVIEWERLib.enumMouseAction.MeasureMouseAction)
     End Sub
 
@@ -430,7 +430,7 @@ Public Class Form1
     End Sub
 
     Private Sub ToolStripButton22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton22.Click
-        'Cirle
+        'Circle
         SetMarkupDefaults()
         AxScviewer1.MarkupDrawElement(enumMarkupElements.circle)
     End Sub
